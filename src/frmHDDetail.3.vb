@@ -274,15 +274,15 @@ Partial Public Class frmHDDetail
         ' here.
         Flow(flowLocation).SCFM = Flow(flowLocation - 1).SCFM
         APD = APD + Evap_cp(1).nAirPd
-        APD = APD + Wheel_ProcPD
+        APD = APD + Unitchk.Wheel_ProcPD
 
 
         APD += FilterDamperLouverPD("SA", Flow(flowLocation).SCFM)
 
-        SPFan_TSP = Math.Round(APD, 2)
-        SPFan_BHP = FanScfmTsp_BHP(SPFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
-        SPFan_BHP_BL = BHP_BeltLoss(SPFan_BHP)
-        SPFan_RPM = FanScfmTsp_RPM(SPFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
+        Unitchk.SPFan_TSP = Math.Round(APD, 2)
+        Unitchk.SPFan_BHP = FanScfmTsp_BHP(Unitchk.SPFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
+        Unitchk.SPFan_BHP_BL = BHP_BeltLoss(Unitchk.SPFan_BHP)
+        Unitchk.SPFan_RPM = FanScfmTsp_RPM(Unitchk.SPFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
 
 
         Select Case opt(13).Optioncode
@@ -293,7 +293,7 @@ Partial Public Class frmHDDetail
         End Select
         ' Converts belt-loss BHP to Btu/h (2545 per hp) and divides by motor efficiency. Option
         ' codes G to M use 0.9 and the rest use 0.8.
-        SA_Dh = SPFan_BHP_BL * 2545 / SA_Dl
+        SA_Dh = Unitchk.SPFan_BHP_BL * 2545 / SA_Dl
         ' Sensible rise is Q / (1.085 × SCFM). For example, 2 BHP / 0.8 gives 6362.5 Btu/h, which
         ' over 2000 SCFM is about 2.93°F.
         DB_differ = SA_Dh / (Flow(flowLocation).SCFM * 1.085)
@@ -324,15 +324,15 @@ Partial Public Class frmHDDetail
         ' The exhaust fan point takes its airflow from point 8.
         Flow(flowLocation).SCFM = Flow(flowLocation - 1).SCFM
         APD = APD + COND_cp(1).nAirPd
-        APD = APD + Wheel_ReactPD
+        APD = APD + Unitchk.Wheel_ReactPD
 
 
         APD += FilterDamperLouverPD("RA", Flow(flowLocation).SCFM)
 
-        RAFan_TSP = Math.Round(APD, 2)
-        RAFan_BHP = FanScfmTsp_BHP(RAFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
-        RAFan_BHP_BL = BHP_BeltLoss(RAFan_BHP)
-        RAFan_RPM = FanScfmTsp_RPM(RAFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
+        Unitchk.RAFan_TSP = Math.Round(APD, 2)
+        Unitchk.RAFan_BHP = FanScfmTsp_BHP(Unitchk.RAFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
+        Unitchk.RAFan_BHP_BL = BHP_BeltLoss(Unitchk.RAFan_BHP)
+        Unitchk.RAFan_RPM = FanScfmTsp_RPM(Unitchk.RAFan_Model, Flow(flowLocation).SCFM, APD, fsaltitude)
 
         Select Case opt(21).Optioncode
             Case "G", "H", "J", "K", "L", "M"
@@ -340,7 +340,7 @@ Partial Public Class frmHDDetail
             Case Else
                 RA_Dl = 0.8
         End Select
-        RA_Dh = RAFan_BHP_BL * 2545 / RA_Dl
+        RA_Dh = Unitchk.RAFan_BHP_BL * 2545 / RA_Dl
         RA_DB_differ = RA_Dh / (Flow(flowLocation).SCFM * 1.085)
         If RA_DB_differ > APD / 2 Then
             RA_DB_differ = APD / 2
@@ -375,27 +375,27 @@ Partial Public Class frmHDDetail
         Dim total_w As Single
         ' Fan and wheel motor hp are converted to watts at 0.7457 kW per hp. Compressor watts are
         ' then added from index 1.
-        total_w = (SPFan_BHP_BL + RAFan_BHP_BL + Wheel_Motor) * 0.7457 * 1000
+        total_w = (Unitchk.SPFan_BHP_BL + Unitchk.RAFan_BHP_BL + Unitchk.Wheel_Motor) * 0.7457 * 1000
         Dim i As Integer
         For i = 1 To UBound(Comp)
             total_w += Comp(i).Watts
         Next
-        TKW = Math.Round(total_w / 1000, 1)
+        Unitchk.TKW = Math.Round(total_w / 1000, 1)
         Dim airLB As Single
         ' Air mass in lb/h is SCFM × density at 70°F × 60 minutes.
         airLB = Flow(2).SCFM * LCDENSITY(70, 0, 0) * 60
         ' Capacity in Btu/h is the enthalpy drop from flow point 2 to flow point 5 times the air
         ' mass.
         cap = (Flow(2).Enthalpy - Flow(5).Enthalpy) * airLB
-        TCapacity = Math.Round(cap / 1000, 1)
+        Unitchk.TCapacity = Math.Round(cap / 1000, 1)
         ' Dividing grains by 7000 gives lb of water per lb of air, so this yields lb/h of moisture
         ' removed.
-        TMoisture = Math.Round((Flow(2).Grain - Flow(5).Grain) / 7000 * airLB, 1)
+        Unitchk.TMoisture = Math.Round((Flow(2).Grain - Flow(5).Grain) / 7000 * airLB, 1)
 
         ' EER is Btu/h per watt and uses the unrounded capacity. MRE uses the already rounded
         ' TMoisture, in lb/h per kW.
-        EER = Math.Round(cap / total_w, 1)
-        MRE = Math.Round(TMoisture / (total_w / 1000), 1)
+        Unitchk.EER = Math.Round(cap / total_w, 1)
+        Unitchk.MRE = Math.Round(Unitchk.TMoisture / (total_w / 1000), 1)
     End Sub
 
 
@@ -497,10 +497,10 @@ Partial Public Class frmHDDetail
             dbDataAdapter.Fill(dbSet, "DesicantWheel")
             dbTable = dbSet.Tables("DesicantWheel")
             Dim dbRow As DataRow = dbTable.Rows(0)
-            Wheel_Depth = dbRow("WheelDepth")
-            Wheel_FaceArea = dbRow("WheelFaceArea")
-            Wheel_Motor = dbRow("WheelMotor")
-            Wheel_RPH = dbRow("WheelRPH")
+            Unitchk.Wheel_Depth = dbRow("WheelDepth")
+            Unitchk.Wheel_FaceArea = dbRow("WheelFaceArea")
+            Unitchk.Wheel_Motor = dbRow("WheelMotor")
+            Unitchk.Wheel_RPH = dbRow("WheelRPH")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
