@@ -421,7 +421,7 @@ cont:
 
             SCFM_E.Text = "" & runrow("SCFM_E")
             DB_E.Text = "" & runrow("DB_E")
-            grain_E.Text = "" & runrow("Grain_R")
+            grain_E.Text = "" & runrow("Grain_E")
 
 
         End If
