@@ -314,6 +314,7 @@ Partial Public Class frmHDDetail
         Flow(flowLocation).Grain = Flow(flowLocation - 1).Grain
         Flow(flowLocation).WB = LCWetBulb(Flow(flowLocation).DB, Flow(flowLocation).Grain, fsaltitude)
         Flow(flowLocation).Dewpoint = LCDewpoint(Flow(flowLocation).Grain, fsaltitude)
+        Flow(flowLocation).Enthalpy = LCEnthalpy(Flow(flowLocation).DB, Flow(flowLocation).Grain)
         '================= Exhaust fan supply ==========================
         Dim RA_Dl As Single
         Dim RA_Dh As Single

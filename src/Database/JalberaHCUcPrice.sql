@@ -5,7 +5,7 @@ CREATE TABLE MHDModelOptions (ItemNo INTEGER, [Option] TEXT, OptionDescIP TEXT,
   PreItem INTEGER, PreOption TEXT, Notes TEXT, [Current] BOOLEAN, ListOrder INTEGER);
 INSERT INTO MHDModelOptions VALUES (1, 'HD', 'Desiccant Dehumidifier', 0, 0, 0, 0, NULL, NULL, NULL, 1, 1);
 INSERT INTO MHDModelOptions VALUES (2, '20', 'HD 20 Series', 18500, 12100, 0, 0, NULL, NULL, NULL, 1, 1);
-INSERT INTO MHDModelOptions VALUES (2, '30', 'HD 30 Series', 0, 0, 26900, 17800, NULL, NULL, NULL, 1, 2);
+INSERT INTO MHDModelOptions VALUES (2, '30', 'HD 30 Series', 0, 0, 26900, 17800, NULL, NULL, 'Discontinued', 0, 2);
 INSERT INTO MHDModelOptions VALUES (3, '04', '4 Ton', 0, 0, 0, 0, 2, '20', NULL, 1, 1);
 INSERT INTO MHDModelOptions VALUES (3, '06', '6 Ton', 2400, 1500, 0, 0, 2, '20', NULL, 1, 2);
 INSERT INTO MHDModelOptions VALUES (3, '10', '10 Ton', 0, 0, 0, 0, 2, '30', NULL, 1, 3);
