@@ -88,7 +88,10 @@ Namespace Global.System.Data.OleDb
             Dim n As Integer = 0
             Dim parts As String() = Regex.Split(CommandText, "('(?:[^']|'')*')")
             For i As Integer = 0 To parts.Length - 1 Step 2
-                parts(i) = Regex.Replace(parts(i), "\?|@\w+", Function(m) "@p" & NextIndex(n))
+                parts(i) = Regex.Replace(parts(i), "\?|@\w+", Function(m)
+                                                                  n += 1
+                                                                  Return "@p" & (n - 1)
+                                                              End Function)
                 parts(i) = Regex.Replace(parts(i), "\bYes\b", "1", RegexOptions.IgnoreCase)
                 If i > 0 Then parts(i) = Regex.Replace(parts(i), "^\s*\+", "||")
                 If i < parts.Length - 1 Then parts(i) = Regex.Replace(parts(i), "\+\s*$", "||")
@@ -99,11 +102,6 @@ Namespace Global.System.Data.OleDb
                 cmd.Parameters.Add(New SqliteParameter("@p" & i, If(value, DBNull.Value)))
             Next
             Return cmd
-        End Function
-
-        Private Shared Function NextIndex(ByRef n As Integer) As Integer
-            n += 1
-            Return n - 1
         End Function
 
         Public Function ExecuteReader() As OleDbDataReader
