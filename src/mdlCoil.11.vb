@@ -280,7 +280,7 @@ L0:
 				End If
 				nExp = mnAsubO / (mnRad * mnwa60 * nFactor)
 				nExpFactor = 1 / System.Math.Exp(nExp)
-				nIDBt = (mcp.nLatDB + nExpFactor * mcp.nEatDb) / (1 - nExpFactor)
+				nIDBt = (mcp.nLatDB - nExpFactor * mcp.nEatDb) / (1 - nExpFactor)
 L1:
 				' Keeps the leaving dry bulb at or above the wet bulb and the entering fluid
 				' temperature before grains are computed.
@@ -502,7 +502,7 @@ lExitfn:
 		End If
 		
 		If nx <= 2 Then
-			nr7 = -1 * System.Math.Log(nx / 2) * nI0 - 0.57721566 + 0.4227842 * (nx / 2) ^ 2 + 0.230069756 * (nx / 2) ^ 4 + 0.0348859 * (nx / 2) ^ 6 + 0.00262698 * (nx / 2) ^ 8 + 0.0001075 * (nx / 2) ^ 10 + 0.0000074 * (nx / 2) ^ 12
+			nr7 = -1 * System.Math.Log(nx / 2) * nI0 - 0.57721566 + 0.4227842 * (nx / 2) ^ 2 + 0.23069756 * (nx / 2) ^ 4 + 0.0348859 * (nx / 2) ^ 6 + 0.00262698 * (nx / 2) ^ 8 + 0.0001075 * (nx / 2) ^ 10 + 0.0000074 * (nx / 2) ^ 12
 			nr4 = (nx * System.Math.Log(nx / 2) * nI1 + 1 + 0.15443144 * (nx / 2) ^ 2 + -0.67278579 * (nx / 2) ^ 4 + -0.18156897 * (nx / 2) ^ 6 + -0.01919402 * (nx / 2) ^ 8 + -0.00110404 * (nx / 2) ^ 10 + -0.00004686 * (nx / 2) ^ 12) / nx
 		Else
 			nr7 = (1.25331414 - 0.07832358 * (2 / nx) ^ 1 + 0.02189568 * (2 / nx) ^ 2 + -0.01062446 * (2 / nx) ^ 3 + 0.00587872 * (2 / nx) ^ 4 + -0.0025154 * (2 / nx) ^ 5 + 0.00053208 * (2 / nx) ^ 6) / ((nx ^ 0.5) * System.Math.Exp(nx))

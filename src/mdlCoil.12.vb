@@ -268,8 +268,8 @@ Partial Module mdlCoil
     'order to calculate the Fouling factor
     'This procedure should be the same for any refrigerant
     '************************************************************************
-    Sub CC_DSRad(ByVal dsSrb As Single, ByVal dsAix As Single, ByVal dsAsubO As Single, _
-                ByVal dsRad As Single, ByVal dsRm As Single)
+    Sub CC_DSRad(ByRef dsSrb As Single, ByRef dsAix As Single, ByRef dsAsubO As Single, _
+                ByRef dsRad As Single, ByRef dsRm As Single)
         Dim clExtArea As Single 'in
         Dim clFacAre As Single 'ft2
         Dim clTubeDia, tmpDia As Single 'in

@@ -446,8 +446,9 @@ L2:
             Next
             mcp.nQs = mnwa60 * nCSubA * (mcp.nEatDb - mcp.nLatDB)
             ' Sensible load at or above total means no latent load remains, so the dry-coil
-            ' recalculation follows.
-            If (mcp.nQs / mcp.nQt >= 1) Then mbIsDryCoil = True
+            ' recalculation follows. It applies the superheat factor itself, so it is taken off
+            ' here first.
+            If (mcp.nQs / mcp.nQt >= 1) Then mbIsDryCoil = True : mcp.nQt = mcp.nQt / mcp.nEvapSuperHeat
         End If
         If mbIsDryCoil Then
             mcp.nQt = mcp.nQt * mcp.nEvapSuperHeat

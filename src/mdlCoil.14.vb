@@ -439,7 +439,7 @@ Err_Renamed:
         nCondensingTemp = mcp.nCondensingTemp
         Select Case mcp.sRefrigerant
             Case "22", "R-22"
-                ' Linear fits in condensing temperature. 407C and 404A reuse the R-22 line.
+                ' Linear fits in condensing temperature. 407C, 404A and 507A reuse the R-22 line.
                 nSGRCoolgp = 94.885065 - (0.20420779 * nCondensingTemp)
             Case "12", "R-12"
                 nSGRCoolgp = 69.033929 - (0.12071429 * nCondensingTemp)
@@ -447,7 +447,7 @@ Err_Renamed:
                 nSGRCoolgp = 105.76255 - (0.31275758 * nCondensingTemp)
             Case "407C", "R-407C"
                 nSGRCoolgp = 94.885065 - (0.20420779 * nCondensingTemp)
-            Case "404A", "R-404A"
+            Case "404A", "R-404A", "507A", "R-507A"
                 nSGRCoolgp = 94.885065 - (0.20420779 * nCondensingTemp)
             Case "134A", "R-134A"
                 nSGRCoolgp = 91.491818 - (0.18663636 * nCondensingTemp)
@@ -623,7 +623,7 @@ Err_Renamed:
     Public Function CC_R22SatPressure(ByVal sRefrigerant As String, ByVal nTF As Single) As Single
 
 
-        Const KTC As Single = 456.69
+        Const KTC As Single = 459.69
 
         Dim nP0 As Single 'Saturation Pressure in Psia
 
@@ -689,7 +689,7 @@ Err_Renamed:
 
     Public Function CC_R22SatTemp(ByVal sRefrigerant As String, ByVal nPsat As Single) As Single
 
-        Const KTC As Single = 456.69
+        Const KTC As Single = 459.69
 
         Dim nC, nD, nE, nF, nG, nH As Single
 

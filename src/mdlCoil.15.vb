@@ -16,7 +16,7 @@ Partial Module mdlCoil
         Dim nArg, nExpV, nF, nDF, nNew, nOld, nErr As Single
         Dim iCount, iDone As Integer
 
-        If sRefrigerant = "22" Then
+        If sRefrigerant = "22" Or sRefrigerant = "R-22" Then
             Rcr = 4.2
             Tcr = 664.5
             Cf = 0.124098
@@ -116,7 +116,7 @@ Partial Module mdlCoil
     ''' Target enthalpy is the suction vapour enthalpy plus nDH. The search runs over temperature at
     ''' the condensing saturation state nTcon.
     ''' </summary>
-    Public Sub CC_GetDischargeTemp(ByVal sRefrigerant As String, ByVal nTevp As Single, ByVal nTsuc As Single, ByVal nTcon As Single, ByVal nDH As Single, ByVal nTdis As Single, ByVal nCPR As Single)
+    Public Sub CC_GetDischargeTemp(ByVal sRefrigerant As String, ByVal nTevp As Single, ByVal nTsuc As Single, ByVal nTcon As Single, ByVal nDH As Single, ByRef nTdis As Single, ByRef nCPR As Single)
         Dim i As Single
         Dim x, y, z, t, result, dT_CPR As Single
         Dim nEntropy As Single
@@ -140,6 +140,7 @@ Partial Module mdlCoil
             ' Accepts when within 0.01 of the target enthalpy, or after 10 corrections.
             If (Abs(z - i) < 0.01) Or m = 10 Then
                 k = 1
+                nTdis = result
             Else
                 ' Each correction uses a one-degree backward difference at the current estimate as
                 ' the slope.

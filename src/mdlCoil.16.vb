@@ -26,7 +26,7 @@ Partial Module mdlCoil
         '       ByVal s_Ref As String                       ' Refrigerant selection
         '                                                   ' Word 22, 12, 500, 502)
         '       ByVal n_ET As Single                        ' Suction Temperature
-        Dim nozzle As Integer
+        Dim nozzle As Single
         Dim A1, B1, C1, D1, E1, F1, G1, H1, I1, J1, K1, L1, M1, N1, O1, P1, Q1, R1, S1, T1 As Single
         Dim U1, V1, W1, X1 As Single
         ' 12000 Btu/h per ton. 36000 Btu/h over 4 circuits gives 3 tons and caps 0.75.
@@ -63,7 +63,7 @@ Partial Module mdlCoil
             leadLen = 20
         ElseIf leadLen > 10 And leadLen <= 15 Then
             leadLen = 15
-        Else
+        ElseIf leadLen <= 10 Then
             leadLen = 10
         End If
 
@@ -167,15 +167,15 @@ Partial Module mdlCoil
         ElseIf F1 < tons Then
             nozzle = 3
         ElseIf E1 < tons Then
-            nozzle = 2
+            nozzle = 2.5
         ElseIf D1 < tons Then
-            nozzle = "2"
-        ElseIf C1 < tons Then
             nozzle = 2
+        ElseIf C1 < tons Then
+            nozzle = 1.5
         ElseIf B1 < tons Then
-            nozzle = "1"
-        ElseIf A1 < tons Then
             nozzle = 1
+        ElseIf A1 < tons Then
+            nozzle = 0.75
         Else
             nozzle = 0
         End If
@@ -418,9 +418,9 @@ Partial Module mdlCoil
             Space34 = tmpHP34 - mCG.ntubeWallThk
 
             ' If carboline or epoxy case, adjust fin spacing.
-            If mCG.sCaseMat = "Epoxy" Then
+            If mCG.sCaseMat = "epoxy coated" Then
                 Space34 = (Space34 - 0.0001)
-            ElseIf mCG.sCaseMat = "Carboline" Then
+            ElseIf mCG.sCaseMat = "carboline" Then
                 Space12 = (Space12 - 0.003)
                 Space34 = (Space34 - 0.003)
             End If

@@ -411,10 +411,10 @@ Partial Module mdlCoil
             If Left$(mCG.sCoilApp, 2) = "RS" Or Left$(mCG.sCoilApp, 2) = "RA" Then
                 'Instead of calculating efficiency use the newly develop correlation from the actual test data in a lab.
                 hadj = 1152 * (mcp.nFluidSCFM + mcp.nscfm) / 2 / 3.1415927 / (lenStack ^ 2)
-                If Left$(mcp.nFluidSCFM, 3) = "RA" Then
+                If Left$(mCG.sCoilApp, 2) = "RA" Then
                     Eff = 90.667 - (hadj * 0.02667)
                 Else
-                    If Val(Right(mcp.nFluidSCFM, 3)) <= 17 Then
+                    If Val(Right(mCG.sCoilApp, 3)) <= 17 Then
                         Eff = 97.8 - (0.05 * hadj)
                     Else
                         Eff = 98.3 - (0.03 * hadj)

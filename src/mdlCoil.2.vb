@@ -53,7 +53,7 @@ Partial Module mdlCoil
                 ' UCase lets lower-case input such as "r-22" match. Refrigerants other than 12 and
                 ' 22 keep the incoming code.
                 Select Case UCase(mcp.sRefrigerant)
-                    Case "12", "R12"
+                    Case "12", "R12", "R-12"
                         If n_Qt <= 6000 Then
                             s_ConnCode = "3"
                         ElseIf n_Qt > 6000 And n_Qt <= 24000 Then
@@ -100,7 +100,7 @@ Partial Module mdlCoil
                 n_Qt = mcp.nQt            '2005.08.04
                 s = UCase(mcp.sRefrigerant)
                 Select Case s
-                    Case "12", "R12"
+                    Case "12", "R12", "R-12"
                         If n_Qt <= 6000 Then
                             s_ConnCode = "2"
                         ElseIf n_Qt > 6000 And n_Qt <= 18000 Then
@@ -335,7 +335,7 @@ Partial Module mdlCoil
                 ' those values gets a factor of 1.
                 nHcan = nRE * nFlPD_interbend * (mcp.ndensity / 62.02) ^ 0.772 * (mcp.nViscosity / 1.67) ^ 0.228
                 nRHDc = nRe1 * nHeadLegLeng * (mcp.ndensity / 62.02) ^ 0.772 * (mcp.nViscosity / 1.67) ^ 0.228
-                CC_nFluidPD = nHcan
+                CC_nFluidPD = nHcan + nRHDc
         End Select
 
         Exit Function
@@ -378,6 +378,8 @@ ErrEnd:
             Loop
             nFrictionFactor = nSrt
         End If
+        ' Straight tube length of one circuit in feet.
+        nLd = 0.0833 * mCG.nFL * mCG.iTH * mCG.iRD / nCircuitQty
         nLd = nFrictionFactor * (nLd * 12 / mnid)
         nHcan = nLd * (mcp.ndensity / 2) * mcp.nFluidTubeVel ^ 2 * (1 / nGc)
         CC_nFluidPD_Renold = nHcan * 0.19248 / 12

@@ -122,7 +122,7 @@ Partial Module mdlCoil
 
     End Function
 
-    Sub CC_GetECCondenserACFM(ByVal ACFM As Single, ByVal nAirPd As Single)
+    Sub CC_GetECCondenserACFM(ByRef ACFM As Single, ByRef nAirPd As Single)
         'Get correct air flow by user sending in a waterside heat transfer.
         'aPDF = Air Pressure drop factor
         'bPDF = coil specific constant
@@ -240,7 +240,7 @@ Partial Module mdlCoil
 
     End Sub
 
-    Sub CC_DSAirPD(ByVal nAcfm As Single, ByVal nAirPd As Single)
+    Sub CC_DSAirPD(ByVal nAcfm As Single, ByRef nAirPd As Single)
 
         'get an  air pressure drop multiplier
         '---------------------------------------------------------------------------------------
@@ -316,9 +316,9 @@ Partial Module mdlCoil
         InGr = LCWBtoGR(mcp.nEatDb, mcp.nEatWb, mcp.iAltitude)
         basePurePD = LCDENSITY(mcp.nEatDb, InGr, mcp.iAltitude)
         OutGr = LCWBtoGR(mcp.nEatDb, mcp.nEatWb, 0)
-        basePurePD_O = LCDENSITY(mcp.nEatDb, InGr, 0)
+        basePurePD_O = LCDENSITY(mcp.nEatDb, OutGr, 0)
 
-        aPDFrwFactor = basePurePD_O / basePurePD
+        aPDFrwFactor = basePurePD / basePurePD_O
 
         nAirPd = nAirPd * thkFactor * aPDFrwFactor
 

@@ -180,7 +180,7 @@ Partial Module mdlCoil
             Case "COAX-2501", "COAX-2501-R"
                 LowerLimit = 8
                 UpperLimit = 20
-            Case "COAX-2301", "COAX-2301-R"
+            Case "COAX-2301", "COAX-2301-R", "COAX-2300", "COAX-2300-R"
                 LowerLimit = 5
                 UpperLimit = 11
             Case "COAX-2751", "COAX-2751-R"
@@ -251,6 +251,9 @@ Partial Module mdlCoil
         ' clamped flow.
         If System.Math.Abs(ctemp - mcp.nCondensingTemp) < 0.5 Then
             mcp.nGpm = GpmCheck
+            ' Fluid mass flow and leaving temperature follow the accepted flow.
+            mcp.nWSubW = GpmCheck * 8.02083333 * mcp.ndensity
+            mcp.nLvgFluidTemp = mcp.nEntFluidTemp + mcp.nQt / (mcp.nSpecificHeat * mcp.nWSubW)
             CC_DoWaterCooledCondenserPressure()
         Else
             ' The load on mcp is halved for the caller, and nGpm is left unchanged.

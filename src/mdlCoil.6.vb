@@ -162,7 +162,7 @@ Partial Module mdlCoil
     ''' saturation pressure from Temp, and "X" gives latent heat from Temp. Any other value computes
     ''' nothing.
     ''' </summary>
-    Public Sub CC_SteamProp(ByVal whichone As String, ByVal Temp As Single, ByVal pressure As Single, ByVal altitude As Single, ByVal latentheat As Single)
+    Public Sub CC_SteamProp(ByVal whichone As String, ByRef Temp As Single, ByRef pressure As Single, ByVal altitude As Single, ByRef latentheat As Single)
         Dim A1, B, c, D, E, f, G, H, i As Single
         Dim J, K, L, M As Single
         Dim N, O, P As Single
@@ -443,7 +443,7 @@ Partial Module mdlCoil
                 nTubeOD = 0.2857143
         End Select
 
-        nTubeID = nTubeOD - (nWallThk / 2)
+        nTubeID = nTubeOD - 2 * nWallThk
         mcp.iTubeQty = iTH * iRD
         ' Each tube length gets 1.5 extra. 1728 is 12 cubed. Example: one tube, nFL 48 and nTubeID
         ' 0.5 give 49.5 × 0.19634 = 9.72, then /1728 = 0.005625, then × 62.4 = 0.351.

@@ -335,9 +335,9 @@ Partial Module mdlCoil
                             If Left(mCG.sFinTreat, 1) = "C" Then
                                 mnRad = 0.1765 * (mcp.nAirvelocity / 100) ^ (-0.5596)
                             ElseIf Left(mCG.sFinTreat, 1) = "S" Then
-                                mnRad = 0.1765 * (mcp.nAirvelocity / 100) ^ (-0.5219)
+                                mnRad = 0.1268 * (mcp.nAirvelocity / 100) ^ (-0.5219)
                             ElseIf Left(mCG.sFinTreat, 1) = "R" Then
-                                mnRad = 0.1765 * (mcp.nAirvelocity / 100) ^ (-0.4183)
+                                mnRad = 0.0738 * (mcp.nAirvelocity / 100) ^ (-0.4183)
                             End If
                             'END
                         End If

@@ -243,7 +243,7 @@ Partial Module mdlCoil
             End If
         Loop Until J = 1
 
-        SC.nLatWB = LCWetBulb(mcp.nEatDb, nGrains, iElivate)
+        SC.nLatWB = LCWetBulb(SC.nLatDB, nGrains, mcp.iAltitude)
         ' Recomputed from the final Qs, which may be the averaged value rather than the last
         ' guess.
         nDTm = nEnthMass - Qs / nMass
@@ -262,6 +262,7 @@ Partial Module mdlCoil
         Else
             SC.nOutletTemp = mcp.nTr - (nLiqEnthalpy - nDTm) / nLvgEnth
             SC.nOutletQuality = 0
+            mcp.nCondensate = nMass
         End If
         SC.nQt = Qs
         SC.nQs = SC.nQt
@@ -356,7 +357,7 @@ Partial Module mdlCoil
     ''' Air-side geometry, film resistance and fin efficiency for the subcooler. scRm is the sum of
     ''' fin resistance and tube-wall resistance.
     ''' </summary>
-    Public Sub CC_SCRad(ByVal Scsrb As Single, ByVal scAix As Single, ByVal scAsubO As Single, ByVal scRad As Single, ByVal scRm As Single)
+    Public Sub CC_SCRad(ByRef Scsrb As Single, ByRef scAix As Single, ByRef scAsubO As Single, ByRef scRad As Single, ByRef scRm As Single)
 
         Dim iTUQty As Integer
         Dim nTD As Single
@@ -523,8 +524,8 @@ Partial Module mdlCoil
                 scRad = 0.176 * (100 / nVe) ^ (0.594)
             ElseIf Left(SC.sFinTreat, 1) = "L" Then
                 scRad = 0.0952 * (100 / nVe) ^ (0.434)
-            ElseIf Left(mCG.sFinTreat, 1) = "R" Then
-                scRad = 0.092 * (100 / mcp.nAirvelocity) ^ (0.444)
+            ElseIf Left(SC.sFinTreat, 1) = "R" Then
+                scRad = 0.092 * (100 / nVe) ^ (0.444)
             ElseIf Left(SC.sFinTreat, 1) = "S" Then
                 scRad = 0.16 * (100 / nVe) ^ (0.554)
             End If

@@ -246,7 +246,7 @@ Partial Module mdlCoil
     ''' Maps a tube-wall code to a wall thickness in inches and a rifled-tubing flag. Only code H
     ''' depends on the coil pattern code.
     ''' </summary>
-    Public Sub AssignWallThickness(ByVal sCoilPatCode As String, ByVal sTubewallcode As String, ByVal ntubeWallThk As Single, ByVal sRifledTubing As String)
+    Public Sub AssignWallThickness(ByVal sCoilPatCode As String, ByVal sTubewallcode As String, ByRef ntubeWallThk As Single, ByRef sRifledTubing As String)
 
         ' Set before the lookup so that plain codes A–G, and any unlisted code, end with "N". Only
         ' I, J, K, L, H and X set "Y".
@@ -296,8 +296,8 @@ Partial Module mdlCoil
     ''' gives a 1.125 connection and a 1.375 manifold.
     ''' </summary>
     Public Sub Config_MainfodOD( _
-      ByVal n_ODMani As Single, _
-      ByVal n_ODConn As Single)
+      ByRef n_ODMani As Single, _
+      ByRef n_ODConn As Single)
 
         ' The comparison is exact, with no trimming. Any code not listed falls to the final Else,
         ' which gives the same sizes as code "3".
@@ -369,7 +369,7 @@ Partial Module mdlCoil
     ''' Maps a fin code to a thickness in inches and a material letter. A code not listed in both
     ''' Selects leaves both values as passed.
     ''' </summary>
-    Public Sub AssignFinThickness(ByVal s_FinThkMat As String, ByVal n_FinThk As Single, ByVal s_FinMaterial As String)
+    Public Sub AssignFinThickness(ByVal s_FinThkMat As String, ByRef n_FinThk As Single, ByRef s_FinMaterial As String)
         '************************************************************************************************
         'DESCRIPTION:
         '   This sub will assign the Fin thickness

@@ -42,6 +42,13 @@ Public Class PsychrometricTests
         Assert.Equal(70.0F, wb, 1)
     End Sub
 
+    <Fact>
+    Public Sub R22_saturation_pressure_and_temperature_take_absolute_temperature_in_Rankine()
+        ' R-22 boils at 40 F under 83.2 psia.
+        Assert.Equal(83.2, mdlCoil.CC_R22SatPressure("R-22", 40), 1)
+        Assert.Equal(40.0, mdlCoil.CC_R22SatTemp("R-22", 83.2), 0)
+    End Sub
+
     ' A coil of the geometry that frmHDDetail.LoadCoilProperty builds from an MHDCoils row.
     Private Shared Function Geometry(app As String, th As Integer, fh As Single, fl As Single, rows As Integer, fed As Integer) As mdlCoil.CoilGeometry
         Dim cg As New mdlCoil.CoilGeometry
