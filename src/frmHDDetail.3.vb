@@ -322,8 +322,9 @@ Partial Public Class frmHDDetail
 
 
         flowLocation = 9
-        ' The exhaust fan point takes its airflow from point 8.
+        ' The exhaust fan point takes its airflow from point 8. APD starts from zero again.
         Flow(flowLocation).SCFM = Flow(flowLocation - 1).SCFM
+        APD = 0
         APD = APD + COND_cp(1).nAirPd
         APD = APD + Unitchk.Wheel_ReactPD
 

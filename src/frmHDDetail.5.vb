@@ -16,7 +16,7 @@ Partial Public Class frmHDDetail
     Private Sub tempinput_A_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TempInput_A.TextChanged
         ' Handlers do nothing until the Activated event has cleared UnitJustLoad.
         If UnitJustLoad = False And chkReact.Checked = True Then
-            grain_E.Text = mdlUOMConvertion.ConvertTemp(TempInput_A.Tag, Val("" & DB_E.Text), Val("" & TempInput_A.Text), UoWinput_A.Items(0), fsaltitude)
+            grain_E.Text = mdlUOMConvertion.ConvertTemp(TempInput_A.Tag, Val("" & DB_A.Text), Val("" & TempInput_A.Text), UoWinput_A.Items(0), fsaltitude)
         End If
     End Sub
 
@@ -56,9 +56,7 @@ Partial Public Class frmHDDetail
 
         'Get RA Condition
         Flow(0).SCFM = ConvertVFR(Val("" & SCFM_A.Text), UnitofMeasure, "IP")
-        ' CDbl, unlike Val, throws on blank or non-numeric text, so an empty dry-bulb box raises
-        ' an exception here instead of reading as zero.
-        Flow(0).DB = convertTemperature(CDbl("" & DB_A.Text), "DB", UnitofMeasure, "IP")
+        Flow(0).DB = convertTemperature(Val("" & DB_A.Text), "DB", UnitofMeasure, "IP")
         DB(0) = Val("" & DB_A.Text)
         WB(0) = Val("" & TempInput_A.Text)
         grainTag(0) = "" & TempInput_A.Tag
@@ -82,7 +80,7 @@ Partial Public Class frmHDDetail
 
         'Get Re-Heat Air Condition
         Flow(1).SCFM = ConvertVFR(Val("" & SCFM_R.Text), UnitofMeasure, "IP")
-        Flow(1).DB = convertTemperature(CDbl("" & DB_R.Text), "DB", UnitofMeasure, "IP")
+        Flow(1).DB = convertTemperature(Val("" & DB_R.Text), "DB", UnitofMeasure, "IP")
         DB(1) = Val("" & DB_R.Text)
         WB(1) = Val("" & tempInput_R.Text)
         grainTag(1) = "" & tempInput_R.Tag
@@ -158,7 +156,7 @@ Partial Public Class frmHDDetail
 
             'Calculate Space Entering Condition
             Flow(6).DB = convertTemperature(Val(DB_E.Text), "DB", UnitofMeasure, "IP")
-            Flow(6).grain = convertTemperature(Val(grain_E.Text), "DB", UnitofMeasure, "IP")
+            Flow(6).grain = convertHumidityRatio(Val(grain_E.Text), UnitofMeasure, "IP")
             Flow(6).WB = LCWetBulb(Flow(6).DB, Flow(6).Grain, fsaltitude)
 
             'Calculate DX Coil Flow
@@ -526,8 +524,8 @@ Partial Public Class frmHDDetail
 
 
     ''' <summary>
-    ''' Only whichitem = 99 does anything, rebinding options 1 to 6. Any other value changes
-    ''' nothing.
+    ''' whichitem = 99 rebinds options 1 to 6; any other value rebinds that option alone, so
+    ''' its description and price follow its code.
     ''' </summary>
     Public Sub UnitCalculateprice_cbo(ByVal whichitem As Integer)
         Dim i As Integer
@@ -535,6 +533,8 @@ Partial Public Class frmHDDetail
             For i = 1 To 6
                 BindCboOption(i, False, 0, True)
             Next
+        Else
+            BindCboOption(whichitem, False, 0, True)
         End If
 
     End Sub

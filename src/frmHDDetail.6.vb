@@ -138,7 +138,7 @@ Partial Public Class frmHDDetail
     End Sub
 
     Sub CheckUnitRunTable(ByVal config As String, ByVal PostHeatChange As Boolean)
-        Dim rowremove As Boolean
+        Dim rowremove As Boolean, anyremove As Boolean
         Dim LineNo As Integer
         Dim CurrentSel As String = ""
         Dim CheckRowIndex As Integer
@@ -162,6 +162,7 @@ Partial Public Class frmHDDetail
                 ConfigStr = "" & EditDS.Tables("UnitRun").Rows(LineNo).Item("configuration")
                 Dim currentSCFM As Single
                 currentSCFM = Val("" & EditDS.Tables("UnitRun").Rows(LineNo).Item("SCFM_D"))
+                rowremove = False
 
                 If ConfigStr <> config Then
 
@@ -213,11 +214,12 @@ Partial Public Class frmHDDetail
                 End If
                 If rowremove = True Then
                     EditDS.Tables("UnitRun").Rows(LineNo).Delete()
+                    anyremove = True
                 End If
 
             Next
             EditDS.Tables("UnitRun").AcceptChanges()
-            If rowremove = True Then
+            If anyremove = True Then
                 RefreshPerformanceOutPut()
             ElseIf CheckRowIndex <> -1 Then
                 grdResult.Select(CheckRowIndex)
@@ -246,6 +248,8 @@ Partial Public Class frmHDDetail
                 SAP.Fill(EditDS, "ModelDefault")
             Catch ex As Exception
                 MsgBox(ex.Message)
+                oledbQuaveLioConn.Close()
+                Exit Sub
             End Try
             oledbQuaveLioConn.Close()
         End If
@@ -391,6 +395,9 @@ Partial Public Class frmHDDetail
         ' opt followed by the number.
         i = Mid(cboitemoption.Name, 4)
         opt(i).Optioncode = cboitemoption.Text
+        ' The description and price follow the new code; the refrigerant's description picks the
+        ' compressor and the coil properties.
+        BindCboOption(i, False, 0, True)
 
         CheckModelDefault()
 

@@ -21,7 +21,7 @@ Partial Public Class frmHDDetail
         Dim objbooks As Excel.Workbook
         Dim objSheet As Excel.Worksheet
 
-        SaveFileDialog1.InitialDirectory = "My Documents\"
+        SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         SaveFileDialog1.Filter = "EXCEL files (*.XLS)|*.XLS|All files (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.RestoreDirectory = True
@@ -101,6 +101,8 @@ Partial Public Class frmHDDetail
                 objExcel.Visible = True
             Catch ex As System.Exception
                 objbooks.Close()
+                objExcel.Quit()
+                MsgBox(ex.Message)
             Finally
                 objbooks = Nothing
                 objSheet = Nothing

@@ -9,6 +9,9 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Application
         Public ReadOnly Property Workbooks As New Workbooks()
         Public Property Visible As Boolean
+
+        Public Sub Quit()
+        End Sub
     End Class
 
     Public Class ApplicationClass

@@ -20,6 +20,7 @@ Public Class OptionTests
     Public Sub A_new_refrigerant_or_voltage_clears_the_runs_and_other_choices_keep_them()
         Using f As frmHDDetail = UnitWindow.Open()
             Assert.Equal(1, Run(f))
+            Dim sst410A As Single = CSng(Runs(f).Rows(0)("SST1"))
             Choose(f.opt4, "S")
             Choose(f.opt6, "C")
             Assert.Equal(1, Runs(f).Rows.Count)
@@ -27,6 +28,10 @@ Public Class OptionTests
             Assert.Equal(0, Runs(f).Rows.Count)
             Assert.Equal("", f.DB_D.Text)
             Assert.Equal(1, Run(f))
+            ' R-22 runs with its own compressor and properties.
+            Dim sst22 As Single = CSng(Runs(f).Rows(0)("SST1"))
+            Assert.InRange(sst22, 30.0F, 60.0F)
+            Assert.NotEqual(sst410A, sst22)
             Choose(f.opt6, "D")
             Assert.Equal(0, Runs(f).Rows.Count)
         End Using
@@ -69,6 +74,17 @@ Public Class InputTests
             Assert.Equal("80", f.DB_E.Text)
             Assert.Equal(CStr(mdlUOMConvertion.ConvertTemp("% RH", 80, 50, "gr/lb", 0)), f.grain_E.Text)
             Assert.True(f.DB_E.ReadOnly AndAlso f.grain_E.ReadOnly)
+            ' A run made unlocked, shown again while locked: the outside air's humidity converts at
+            ' its own dry bulb.
+            Raise(f.chkReact, "OnClick", EventArgs.Empty)
+            Type(f.DB_E, "70")
+            Run(f)
+            Raise(f.chkReact, "OnClick", EventArgs.Empty)
+            f.grdResult.CurrentRowIndex = 0
+            Raise(f.grdResult, "OnClick", EventArgs.Empty)
+            Assert.Equal("70", f.DB_E.Text)
+            Type(f.TempInput_A, "60")
+            Assert.Equal(CStr(mdlUOMConvertion.ConvertTemp("% RH", 80, 60, "gr/lb", 0)), f.grain_E.Text)
         End Using
     End Sub
 
@@ -144,6 +160,11 @@ Public Class RunTests
             Type(f.TempInput_A, "400")
             Assert.Equal(0, Run(f))
             Assert.StartsWith("Error Inputs:", f.Errorbox.Text)
+            ' An empty dry bulb reads as 0, so 144 gr are off the chart.
+            Type(f.TempInput_A, "144")
+            Type(f.DB_A, "")
+            Assert.Equal(0, Run(f))
+            Assert.StartsWith("Error Inputs:", f.Errorbox.Text)
         End Using
     End Sub
 
@@ -155,6 +176,16 @@ Public Class RunTests
             Type(f.DB_R, "76")
             Assert.Equal("", f.DB_D.Text)
             Assert.Equal("", f.txtSST1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub The_exhaust_fan_works_against_the_reactivation_sides_drops_only()
+        Using f As frmHDDetail = UnitWindow.Open()
+            Run(f)
+            Dim u As Object = Field(f, "Unitchk"), flow As Object = Field(f, "Flow"), cond As Object = Field(f, "COND_cp")
+            Dim apd As Single = cond(1).nAirPd + u.Wheel_ReactPD + f.FilterDamperLouverPD("RA", flow(9).SCFM)
+            Assert.Equal(Math.Round(apd, 2), CDbl(u.RAFan_TSP), 2)
         End Using
     End Sub
 

@@ -45,6 +45,11 @@ Module UnitWindow
         Raise(box, "OnSelectionChangeCommitted", EventArgs.Empty)
     End Sub
 
+    ' A private field of the unit window.
+    Public Function Field(f As frmHDDetail, name As String) As Object
+        Return GetType(frmHDDetail).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
+    End Function
+
     Public Function Runs(f As frmHDDetail) As DataTable
         Return CType(GetType(frmHDDetail).GetField("EditDS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables("UnitRun")
     End Function
