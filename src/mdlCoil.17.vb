@@ -414,7 +414,7 @@ Partial Module mdlCoil
                 If Left$(mCG.sCoilApp, 2) = "RA" Then
                     Eff = 90.667 - (hadj * 0.02667)
                 Else
-                    If Val(Right(mCG.sCoilApp, 3)) <= 17 Then
+                    If Val(Right(mcp.nFluidSCFM, 3)) <= 17 Then
                         Eff = 97.8 - (0.05 * hadj)
                     Else
                         Eff = 98.3 - (0.03 * hadj)
