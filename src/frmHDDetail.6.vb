@@ -397,7 +397,7 @@ Partial Public Class frmHDDetail
         opt(i).Optioncode = cboitemoption.Text
         ' The description and price follow the new code; the refrigerant's description picks the
         ' compressor and the coil properties.
-        BindCboOption(i, False, 0, True)
+        UnitCalculateprice_cbo(i)
 
         CheckModelDefault()
 
