@@ -51,7 +51,7 @@ Module UnitWindow
     End Function
 
     Public Function Runs(f As frmHDDetail) As DataTable
-        Return CType(GetType(frmHDDetail).GetField("EditDS", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f), DataSet).Tables("UnitRun")
+        Return CType(Field(f, "EditDS"), DataSet).Tables("UnitRun")
     End Function
 
     Public Function Run(f As frmHDDetail) As Integer
