@@ -508,7 +508,7 @@ Partial Public Class frmHDDetail
     ''' <summary>
     ''' Both this button and closing the form end the whole application.
     ''' </summary>
-    Private Sub brnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         Application.Exit()
     End Sub
 
@@ -517,7 +517,7 @@ Partial Public Class frmHDDetail
     End Sub
 
 
-    Private Sub frmUnitDetail_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmHDDetail_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Application.Exit()
 
     End Sub
