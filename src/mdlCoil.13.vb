@@ -293,7 +293,7 @@ Partial Module mdlCoil
                 np = mnAsubO / (mnRad * mnwa60 * nCSubA)
                 ' nExitEnth = e^-np is the fraction of entering air left unchanged. For example,
                 ' np = 2 gives 0.135, and the leaving dry bulb is mixed in that proportion.
-                nExitEnth = 1 / System.Math.Exp(CDbl(np))
+                nExitEnth = 1 / System.Math.Exp(np)
                 nLAtwb = nEnthalpy - (nEnthalpy - nLatDDwpManometer) / (1 - nExitEnth)
                 nLatDB = CC_nEnthalphySatTemp(nLAtwb, mcp.nEatDb, mcp.nEatWb, nOXsub)
                 mcp.nLatDB = nLatDB + nExitEnth * (mcp.nEatDb - nLatDB)
