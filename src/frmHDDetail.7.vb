@@ -25,7 +25,7 @@ Partial Public Class frmHDDetail
         SaveFileDialog1.Filter = "EXCEL files (*.XLS)|*.XLS|All files (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.RestoreDirectory = True
-        fFileName = Application.StartupPath.ToString & "\XLS\Template.XLS"
+        fFileName = Application.StartupPath & "\XLS\Template.XLS"
 
         If (SaveFileDialog1.ShowDialog = DialogResult.OK) Then
             fFileNameAndPath = SaveFileDialog1.FileName

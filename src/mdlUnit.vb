@@ -14,9 +14,9 @@ Module mdlUnit
         ' The database files are located relative to the executable's folder, under Database. The
         ' connections are only configured here; GetHeatSizeCode opens and closes the main one
         ' around its own query.
-        oledbQuaveLioConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath.ToString & "\Database\JalberaHCUc.mdb; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-        oledbPriceConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath.ToString & "\Database\JalberaHCUcPrice.mdb; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-        oledbCustConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath.ToString & "\Database\JalberaCustomer_HCUc.mdb"
+        oledbQuaveLioConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath & "\Database\JalberaHCUc.mdb; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
+        oledbPriceConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath & "\Database\JalberaHCUcPrice.mdb; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
+        oledbCustConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & Application.StartupPath & "\Database\JalberaCustomer_HCUc.mdb"
         Dim fAbout As New frmAbout()
         fAbout.Text = "Jalbera QuaveLio Products - HD Module - " + Application.ProductVersion
         ' Application.Run returns when the about form closes, so that form's lifetime is the
