@@ -29,7 +29,7 @@ Public Class StartTests
         Assert.NotNull(about)
         Assert.StartsWith("Jalbera QuaveLio Products - HD Module - ", about.Invoke(Function() about.Text))
         Assert.EndsWith("\Database\JalberaCustomer_HCUc.mdb", mdlUnit.oledbCustConn.ConnectionString)
-        PointAt(Application.StartupPath.ToString)
+        PointAt(Application.StartupPath)
         about.Invoke(Sub() CType(about, frmAbout).btnOK.PerformClick())
         Dim unit As frmHDDetail = WaitFor(Function() Application.OpenForms.OfType(Of frmHDDetail).FirstOrDefault())
         Assert.NotNull(unit)
@@ -47,7 +47,7 @@ Public Class StartTests
         Assert.True(main.Join(15000))
 
         about = StartMain(main)
-        PointAt(Application.StartupPath.ToString)
+        PointAt(Application.StartupPath)
         about.Invoke(Sub() CType(about, frmAbout).btnOK.PerformClick())
         Dim unit As frmHDDetail = WaitFor(Function() Application.OpenForms.OfType(Of frmHDDetail).FirstOrDefault())
         unit.Invoke(Sub() unit.btnExit.PerformClick())
